@@ -26,12 +26,12 @@ Public Class aiTCPServer
         If tcpClientList.Count > 0 Then
             Dim tcp As New aiTcpClient
             ' With IsOnlyClient set or an empty id, the first listed client is used; otherwise the
-            ' client whose clientKey equals id.
+            ' client whose clientId equals id.
             If IsOnlyClient Or _id.Length <= 0 Then
                 tcp = tcpClientList(0)
             Else
                 SyncLock listLock
-                    tcp = (tcpClientList.FindAll(Function(pre) pre.clientKey = _id)).ToList.FirstOrDefault
+                    tcp = (tcpClientList.FindAll(Function(pre) pre.clientId = _id)).ToList.FirstOrDefault
                 End SyncLock
             End If
             Try
@@ -51,7 +51,7 @@ Public Class aiTCPServer
         ' A disconnected client is removed from the list before the host hears of it.
         If Not status Then
             SyncLock listLock
-                tcpClientList.RemoveAll(Function(pre) pre.clientKey = tcp.clientKey)
+                tcpClientList.RemoveAll(Function(pre) pre.clientId = tcp.clientId)
             End SyncLock
         End If
         ' The host's DeviceStatus handler runs on its own background thread, not on the thread
@@ -68,7 +68,7 @@ Public Class aiTCPServer
     End Sub
 
     Public Sub CloseClient(clientId As String)
-        Dim tcp As aiTcpClient = tcpClientList.Find(Function(pre) pre.clientKey = clientId)
+        Dim tcp As aiTcpClient = tcpClientList.Find(Function(pre) pre.clientId = clientId)
         If Not tcp Is Nothing Then
             tcp.closeConnect()
         End If
