@@ -1,0 +1,122 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+Imports Newtonsoft.Json
+Imports VCOM2005
+Imports Xunit
+
+Public Class BridgeTests
+
+    <Fact>
+    Public Sub ServerModeCarriesBytesBothWaysAndASecondClientReplacesTheFirst()
+        Using pty As New Pty("COM31"), row = StartBridge(Bridge(1, "COM31", "", 9311, COM2TCP.EnumServerMode.Server))
+            Dim first = Connect(9311)
+            Assert.True(WaitUntil(Function() row.Trangthai = 1))
+            pty.Send("from com")
+            Assert.Equal("from com", ReceiveText(first, 8))
+            Send(first, "from tcp")
+            Assert.Equal("from tcp", pty.Receive(8))
+            Assert.True(WaitUntil(Function() row.RecieveCOM = 8 AndAlso row.RecieveTCP = 8))
+
+            Dim second = Connect(9311)
+            Assert.Equal(0, first.GetStream().Read(New Byte(0) {}, 0, 1))
+            pty.Send("to second")
+            Assert.Equal("to second", ReceiveText(second, 9))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClientModeCarriesBytesBothWaysAndConnectsAgainAfterADrop()
+        Dim listener As New TcpListener(IPAddress.Loopback, 9312)
+        listener.Start()
+        Using pty As New Pty("COM32"), row = StartBridge(Bridge(1, "COM32", "127.0.0.1", 9312, COM2TCP.EnumServerMode.Client))
+            Dim remote = listener.AcceptTcpClient()
+            remote.ReceiveTimeout = 5000
+            Assert.True(WaitUntil(Function() row.Trangthai = 1))
+            Send(remote, "from tcp")
+            Assert.Equal("from tcp", pty.Receive(8))
+            pty.Send("from com")
+            Assert.Equal("from com", ReceiveText(remote, 8))
+
+            remote.Close()
+            Dim again = listener.AcceptTcpClientAsync()
+            Assert.True(again.Wait(15000))
+            pty.Send("again")
+            again.Result.ReceiveTimeout = 5000
+            Assert.Equal("again", ReceiveText(again.Result, 5))
+        End Using
+        listener.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LoginJsonIsAcceptedOnlyWithTheBridgesUserAndPassword()
+        Using pty As New Pty("COM33"), row = StartBridge(Bridge(1, "COM33", "", 9313, COM2TCP.EnumServerMode.Server, "cp1321", "ann", "secret"))
+            Dim intruder = Connect(9313)
+            Send(intruder, New clsSessionLoginData With {.user = "ann", .password = "wrong"}.GetJson())
+            Threading.Thread.Sleep(500)
+            Send(intruder, "not for the port")
+            Threading.Thread.Sleep(1000)
+            Assert.Equal("", pty.Received)
+            Assert.Equal(0, row.Trangthai)
+
+            Dim owner = Connect(9313)
+            Send(owner, New clsSessionLoginData With {.user = "ann", .password = "secret"}.GetJson())
+            Assert.True(WaitUntil(Function() row.Trangthai = 1))
+            Send(owner, "for the port")
+            Assert.Equal("for the port", pty.Receive(12))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EncryptedModeSendsASessionTakesAnRsaLoginAndEncryptsTheDataBothWays()
+        Dim keys = NewKeyFiles()
+        Using pty As New Pty("COM34"), row = StartBridge(Bridge(1, "COM34", "", 9314, COM2TCP.EnumServerMode.Server, "cp1507", "ann", "secret", keys(0), keys(1)))
+            Dim tcp = Connect(9314)
+            Dim session = JsonConvert.DeserializeObject(Of clsSession)(ReceiveText(tcp, 22)).session
+            Dim login = New clsSessionClient(session, "ann", "secret").GetJson()
+            Send(tcp, Vars.Encrypt_Full(Key(keys(1)), Encoding.UTF8.GetBytes(login)))
+            Assert.True(WaitUntil(Function() row.Trangthai = 1))
+
+            Send(tcp, "short")
+            Threading.Thread.Sleep(300)
+            Send(tcp, Vars.Encrypt_Full(Key(keys(1)), Encoding.UTF8.GetBytes("sealed")))
+            Assert.Equal("sealed", pty.Receive(6))
+            Assert.Equal("", pty.Received)
+
+            pty.Send("from com")
+            Dim block = Receive(tcp, 128)
+            Assert.Equal("from com", Encoding.UTF8.GetString(Vars.Decrypt(Key(keys(0)), block)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EncryptedClientAnswersTheSessionWithAnRsaLogin()
+        Dim keys = NewKeyFiles()
+        Dim listener As New TcpListener(IPAddress.Loopback, 9315)
+        listener.Start()
+        Using pty As New Pty("COM35"), row = StartBridge(Bridge(1, "COM35", "127.0.0.1", 9315, COM2TCP.EnumServerMode.Client, "cp1507", "ann", "secret", keys(0), keys(1)))
+            Dim remote = listener.AcceptTcpClient()
+            remote.ReceiveTimeout = 5000
+            Send(remote, "{""session"":""0A1B2C3D""}")
+            Dim login = JsonConvert.DeserializeObject(Of clsSessionClient)(Encoding.UTF8.GetString(Vars.Decrypt(Key(keys(0)), Receive(remote, 128))))
+            Assert.Equal({"0A1B2C3D", "ann", "secret"}, {login.session, login.user, login.password})
+
+            Send(remote, Vars.Encrypt_Full(Key(keys(1)), Encoding.UTF8.GetBytes("sealed")))
+            Assert.Equal("sealed", pty.Receive(6))
+        End Using
+        listener.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub StartListenStartsEveryBridgeWithoutRows()
+        WriteConfig(Bridge(1, "COM36", "", 9316, COM2TCP.EnumServerMode.Server))
+        Using pty As New Pty("COM36")
+            Assert.Equal("1 Bridge Started.", New frmMain().startListen())
+            Dim tcp = Connect(9316)
+            Threading.Thread.Sleep(500)
+            pty.Send("started")
+            Assert.Equal("started", ReceiveText(tcp, 7))
+        End Using
+    End Sub
+
+End Class
