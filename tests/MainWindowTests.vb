@@ -32,6 +32,20 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub PortTreeListsEachReservationWithItsUrl()
+        WriteConfig()
+        IO.File.Delete(Environment.GetEnvironmentVariable("NETSH_URLACL"))
+        App.ComCommands.DosCommand(Nothing, "netsh.exe http add urlacl url=http://+:8080/x/ user=Everyone")
+        App.ComCommands.DosCommand(Nothing, "netsh.exe http add urlacl url=http://+:9090/y/ user=Everyone")
+        Using main = Shown(New frmMain())
+            Dim tree = Find(Of TreeView)(main, "PortTreeView")
+            Assert.Equal({"Port 8080", "Port 9090"}, tree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+            Assert.Equal("http://+:8080/x/", tree.Nodes(0).Nodes.Cast(Of TreeNode).Single().Text)
+            Assert.Equal("http://+:9090/y/", tree.Nodes(1).Nodes.Cast(Of TreeNode).Single().Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WriteNodeIsReadBackAndAMissingNodeGivesTheDefault()
         WriteConfig()
         Dim xml As New Process_XML(ConfigPath)

@@ -8,8 +8,9 @@ dotnet build Tests.vbproj -nologo -v q
 out=bin/Debug/net48
 runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48"
 cp "$runner"/xunit.console.exe* "$runner"/xunit.runner.*.dll "$out"/
+export PATH="$PWD/../stubs:$PATH"
 cd "$out"
-export MONO_IOMAP=all
+export MONO_IOMAP=all NETSH_URLACL="$PWD/urlacl"
 set +e
 xvfb-run -a mono xunit.console.exe Tests.dll -noappdomain -parallel none "$@" | tee xunit.log
 set -e
