@@ -90,6 +90,16 @@ Public Class BridgeTests
     End Sub
 
     <Fact>
+    Public Sub RsaSplitsLongDataIntoBlocksAndDropsAPartialBlock()
+        Dim keys = NewKeyFiles()
+        Dim data = Encoding.UTF8.GetBytes(New String("x"c, 300))
+        Dim sealed = Vars.Encrypt_Full(Key(keys(1)), data)
+        Assert.Equal(3 * 128, sealed.Length)
+        Assert.Equal(data, Vars.Decrypt(Key(keys(0)), sealed))
+        Assert.Null(Vars.Decrypt(Key(keys(0)), sealed.Take(200).ToArray()))
+    End Sub
+
+    <Fact>
     Public Sub EncryptedClientAnswersTheSessionWithAnRsaLogin()
         Dim keys = NewKeyFiles()
         Dim listener As New TcpListener(IPAddress.Loopback, 9315)
