@@ -75,7 +75,7 @@ Public Class TcpLibraryTests
         Dim first = Connect(9403)
         Up(status, 1)
         Dim second = Connect(9403)
-        Dim ids = Up(status, 2)
+        Up(status, 2)
         Assert.Equal(0, first.GetStream().Read(New Byte(0) {}, 0, 1))
         Assert.True(server.SendDataByte("", Encoding.UTF8.GetBytes("only")))
         Assert.Equal("only", ReceiveText(second, 4))
