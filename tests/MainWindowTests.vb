@@ -1,3 +1,4 @@
+Imports System.IO
 Imports VCOM2005
 Imports Xunit
 
@@ -79,6 +80,21 @@ Public Class MainWindowTests
         Dim reread As New COM2TCP()
         reread.LoadXML(New Process_XML(ConfigPath), 1)
         Assert.Equal({"COM5", "localhost", "4002", "Server"}, RowTexts(reread))
+    End Sub
+
+    <Fact>
+    Public Sub ServiceCountsAsRunningWhileItsProcessRuns()
+        Dim service = Path.Combine(Path.GetTempPath(), "UCMServer")
+        File.Copy("/bin/sleep", service, True)
+        Dim main As New frmMain()
+        Dim p = Process.Start(New ProcessStartInfo(service, "60") With {.UseShellExecute = False})
+        Try
+            Assert.True(main.ServicesStatus())
+        Finally
+            p.Kill()
+            p.WaitForExit()
+        End Try
+        Assert.False(main.ServicesStatus())
     End Sub
 
     Private Function RowTexts(ByVal row As COM2TCP) As String()
