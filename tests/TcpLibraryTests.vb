@@ -98,6 +98,18 @@ Public Class TcpLibraryTests
     End Sub
 
     <Fact>
+    Public Sub ServerListenAgainKeepsListeningAndAPortInUseThrows()
+        Dim status As New ConcurrentQueue(Of Tuple(Of String, Boolean))
+        Dim server = Listen(9406, False, status)
+        Thread.Sleep(300)
+        server.ServerListen()
+        Connect(9406)
+        Assert.Single(Up(status, 1))
+        Assert.Throws(Of SocketException)(Sub() Call New aiTCPServer With {.TCPPort = 9406}.ServerListen())
+        server.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub StopListenStopsAccepting()
         Dim server = Listen(9405, False, New ConcurrentQueue(Of Tuple(Of String, Boolean)))
         Connect(9405).Close()

@@ -87,10 +87,18 @@ Public Class aiTCPServer
     End Property
 
     ''' <summary>
-    ''' Accepting runs on a background thread, so this returns at once and does not keep the process
-    ''' alive.
+    ''' The listener starts on the caller's thread, so a port already in use throws here. Accepting
+    ''' runs on a background thread, so this returns at once and does not keep the process alive.
     ''' </summary>
     Public Sub ServerListen()
+        ' Once stopListen or Dispose has run, calling ServerListen again does nothing.
+        If isStopListen Then
+            Return
+        End If
+        If TCPServer Is Nothing Then
+            TCPServer = New TcpListener(IPAddress.Any, _tcpPort)
+        End If
+        TCPServer.Start()
         Dim t = New Thread(AddressOf self_ServerListen) With {
                     .IsBackground = True
                 }
@@ -99,16 +107,6 @@ Public Class aiTCPServer
 
     Private Sub self_ServerListen()
         Try
-            ' Once stopListen or Dispose has run, calling ServerListen again does nothing.
-            If isStopListen Then
-                Return
-            End If
-            If TCPServer Is Nothing Then
-                TCPServer = New TcpListener(IPAddress.Any, _tcpPort)
-                TCPServer.Start()
-            Else
-                TCPServer.Stop()
-            End If
             While Not isStopListen
                 Try
                     ' Blocks until a client connects; stopping the listener makes this throw, and
@@ -126,14 +124,16 @@ Public Class aiTCPServer
                         ' In single-client mode existing connections are closed before the new one
                         ' is added.
                         If IsOnlyClient Then
-                            For Each t As aiTcpClient In tcpClientList
-                                Try
-                                    t.closeConnect()
-                                Catch ex As Exception
+                            SyncLock listLock
+                                For Each t As aiTcpClient In tcpClientList
+                                    Try
+                                        t.closeConnect()
+                                    Catch ex As Exception
 
-                                End Try
+                                    End Try
 
-                            Next
+                                Next
+                            End SyncLock
                         End If
 
                         SyncLock listLock
@@ -165,12 +165,18 @@ Public Class aiTCPServer
 
     End Sub
 
+    ''' <summary>
+    ''' Stops listening and closes every accepted client.
+    ''' </summary>
     Public Sub Dispose()
         Try
             isStopListen = True
             If Not TCPServer Is Nothing Then
                 TCPServer.Stop()
             End If
+            SyncLock listLock
+                tcpClientList.ForEach(Sub(t) t.closeConnect())
+            End SyncLock
         Catch ex As Exception
         End Try
     End Sub
