@@ -26,6 +26,16 @@ Public Class BridgeTests
     End Sub
 
     <Fact>
+    Public Sub AServerBridgeOnAPortInUseSaysSo()
+        Dim other As New TcpListener(IPAddress.Any, 9317)
+        other.Start()
+        Using pty As New Pty("COM37"), row = StartBridge(Bridge(1, "COM37", "", 9317, COM2TCP.EnumServerMode.Server))
+            Assert.Equal("Khong mo cong TCP", Find(Of TextBox)(row, "txtStatus").Text)
+        End Using
+        other.Stop()
+    End Sub
+
+    <Fact>
     Public Sub ClientModeCarriesBytesBothWaysAndConnectsAgainAfterADrop()
         Dim listener As New TcpListener(IPAddress.Loopback, 9312)
         listener.Start()

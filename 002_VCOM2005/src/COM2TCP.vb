@@ -273,7 +273,11 @@ Public Class COM2TCP
         SetText(StringTable.cp(1219), Me.txtStatus)
         aiServer.IsOnlyClient = True
         aiServer.TCPPort = Me.TCPPort
-        aiServer.ServerListen()
+        Try
+            aiServer.ServerListen()
+        Catch ex As Exception
+            SetText("Khong mo cong TCP", Me.txtStatus)
+        End Try
     End Sub
 
     Private Sub srl_DataReceived(ByVal sender As Object, ByVal e As SerialDataReceivedEventArgs) Handles srl.DataReceived
@@ -359,7 +363,9 @@ Public Class COM2TCP
 
     Private Sub SocketUCClose(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         Try
-            aiServer.stopListen()
+            ' The connections closed here report it from other threads; a disposed row shows nothing.
+            flagDisplay = False
+            aiServer.Dispose()
             aiClient.closeConnect()
             aiCloud.closeConnect()
             If srl.IsOpen Then
@@ -591,7 +597,7 @@ Public Class COM2TCP
                             aiClient1.user = DeviceUser
                             aiClient1.password = DevicePassword
                             aiClient1.id = StringTable.cp(1637)
-                            aiClient1.serial = DeviceUser
+                            aiClient1.serial = DeviceSerial
                             aiClient1.session = sessionInfo.session
                             Dim strJsonClient = sessionClient2.GetJson
                             Dim datatoSend As Byte() = System.Text.Encoding.UTF8.GetBytes(strJsonClient)
