@@ -42,6 +42,25 @@ Public Module Helpers
         Return Find(Of Control)(main, "Pannel").Controls.OfType(Of VCOM2005.COM2TCP).ToList()
     End Function
 
+    ''' <summary>
+    ''' Clicks the button; a message box that the click shows is closed, so that no test waits on
+    ''' it, and its caption is returned (Nothing when none showed).
+    ''' </summary>
+    Public Function Click(ByVal button As Button) As String
+        Dim caption As String = Nothing
+        Using closer As New Timer With {.Interval = 300}
+            AddHandler closer.Tick, Sub()
+                                        For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
+                                            caption = box.Text
+                                            box.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            button.PerformClick()
+        End Using
+        Return caption
+    End Function
+
     Public Function Shown(ByVal main As Form) As Form
         main.Show()
         Application.DoEvents()

@@ -83,6 +83,16 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub SettingsDialogKeepsTheSavedReconnectAndAsksNoHostOfAServer()
+        Dim dlg As New frmSetup() With {._BridgeID = 1, ._ComPort = "COM5", ._TCPPort = 4002, ._Reconnect = 7,
+                                        ._ServerMode = COM2TCP.EnumServerMode.Server}
+        dlg.Show()
+        Assert.Null(Click(Find(Of Button)(dlg, "cmdSave")))
+        Assert.Equal(DialogResult.OK, dlg.DialogResult)
+        Assert.Equal(7, dlg._Reconnect)
+    End Sub
+
+    <Fact>
     Public Sub ServiceCountsAsRunningWhileItsProcessRuns()
         Dim service = Path.Combine(Path.GetTempPath(), "UCMServer")
         File.Copy("/bin/sleep", service, True)

@@ -23,11 +23,11 @@ Public Class frmSetup
         txtComPort.Text = _ComPort
         txtIPOrName_DeviceID.Text = _IPorName
         txtTcpPort_DevicePort.Text = _TCPPort
-        txtReconnect.Text = _Reconnect.ToString
-        ' Setting this index raises SelectedIndexChanged, which relabels the fields and overwrites
-        ' txtReconnect with 3. The index of each combo item must follow the order of its enum's
-        ' values.
+        ' Setting this index raises SelectedIndexChanged, which relabels the fields and sets
+        ' txtReconnect to 3, so the saved value is put there after it. The index of each combo item
+        ' must follow the order of its enum's values.
         cboTCPMode.SelectedIndex = _ServerMode
+        txtReconnect.Text = _Reconnect.ToString
         cboSecureSocket.SelectedIndex = _SecureSocket
         txtSocketUser.Text = _SocketUser
         txtSocketPassword.Text = _SocketPassword
@@ -72,8 +72,8 @@ Public Class frmSetup
                 Return
             End If
 
-            'Device name
-            If txtIPOrName_DeviceID.Text.Length <= 0 Then
+            'Device name, not asked of a server, whose host box is hidden
+            If cboTCPMode.SelectedIndex <> EnumServerMode.Server AndAlso txtIPOrName_DeviceID.Text.Length <= 0 Then
                 MsgBox("Invalid data. Enter valid data.", MsgBoxStyle.OkOnly, "Error")
                 Return
             End If
@@ -170,9 +170,6 @@ Public Class frmSetup
 
     End Sub
 
-    ''' <summary>
-    ''' Save still requires the host box to be non-empty even when index 1 hides it.
-    ''' </summary>
     Private Sub cboTCPMode_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboTCPMode.SelectedIndexChanged
 
         If cboTCPMode.SelectedIndex = 0 Then
