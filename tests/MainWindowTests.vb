@@ -47,6 +47,20 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub DeletePortDropsTheReservationOfTheSelectedPort()
+        WriteConfig()
+        IO.File.Delete(Environment.GetEnvironmentVariable("NETSH_URLACL"))
+        App.ComCommands.DosCommand(Nothing, "netsh.exe http add urlacl url=http://+:8080 user=Everyone")
+        App.ComCommands.DosCommand(Nothing, "netsh.exe http add urlacl url=http://+:9090 user=Everyone")
+        Using main = Shown(New frmMain())
+            Dim tree = Find(Of TreeView)(main, "PortTreeView")
+            tree.SelectedNode = tree.Nodes(1)
+            Assert.Null(Click(Find(Of Button)(main, "cmdDeletePort")))
+            Assert.Equal({"Port 8080"}, tree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WriteNodeIsReadBackAndAMissingNodeGivesTheDefault()
         WriteConfig()
         Dim xml As New Process_XML(ConfigPath)

@@ -330,9 +330,10 @@ Public Class frmMain
                 MsgBox("Chọn gián để huỷ bind. (Select Bind)", MsgBoxStyle.Information, "VComConfig")
                 Exit Sub
             End Try
-            If stValue.Length >= 17 Then
-                If stValue.Substring(0, 17) = "Port orl reserva" Then
-                    intValue = Integer.Parse(stValue.Substring(18, stValue.Length - 19))
+            ' A port node of the tree reads "Port " and the port number, as cmdSystray_Click adds it.
+            If stValue.Length >= 6 Then
+                If stValue.Substring(0, 5) = "Port " Then
+                    intValue = Integer.Parse(stValue.Substring(5))
                     If intValue >= 0 Then
                         delCommand = "netsh.exe http delete urlacl url=http://+:" & intValue.ToString
                         Dim chamcham As List(Of String) = ComCommands.DosCommand(Me, delCommand)
@@ -400,10 +401,12 @@ Public Class frmMain
             Exit Sub
         End If
 
-        ' Only the highest-numbered bridge is removed, whichever row is selected. Its XML nodes
-        ' are left in place; lowering the stored count is what stops them being loaded.
+        ' Only the highest-numbered bridge is removed, whichever row is selected, and disposed, which
+        ' closes its COM port and connections. Its XML nodes are left in place; lowering the stored
+        ' count is what stops them being loaded.
         numberOfBridge = numberOfBridge - 1
         ReDim Preserve CMS(numberOfBridge)
+        CMS(numberOfBridge).Dispose()
         ' The panel is rebuilt from the shortened array so the dropped control leaves the view.
         Pannel.Controls.Clear()
         For i As Integer = 0 To numberOfBridge - 1
