@@ -33,30 +33,21 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub PortTreeListsEachReservationWithItsUrl()
+    Public Sub PortTreeListsEachReservationWithItsUrlAndDeletePortDropsTheSelectedPort()
         WriteConfig()
         IO.File.Delete(Environment.GetEnvironmentVariable("NETSH_URLACL"))
         App.ComCommands.DosCommand(Nothing, "netsh.exe http add urlacl url=http://+:8080/x/ user=Everyone")
         App.ComCommands.DosCommand(Nothing, "netsh.exe http add urlacl url=http://+:9090/y/ user=Everyone")
+        App.ComCommands.DosCommand(Nothing, "netsh.exe http add urlacl url=http://+:7070 user=Everyone")
         Using main = Shown(New frmMain())
             Dim tree = Find(Of TreeView)(main, "PortTreeView")
-            Assert.Equal({"Port 8080", "Port 9090"}, tree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+            Assert.Equal({"Port 8080", "Port 9090", "Port 7070"}, tree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
             Assert.Equal("http://+:8080/x/", tree.Nodes(0).Nodes.Cast(Of TreeNode).Single().Text)
             Assert.Equal("http://+:9090/y/", tree.Nodes(1).Nodes.Cast(Of TreeNode).Single().Text)
-        End Using
-    End Sub
 
-    <Fact>
-    Public Sub DeletePortDropsTheReservationOfTheSelectedPort()
-        WriteConfig()
-        IO.File.Delete(Environment.GetEnvironmentVariable("NETSH_URLACL"))
-        App.ComCommands.DosCommand(Nothing, "netsh.exe http add urlacl url=http://+:8080 user=Everyone")
-        App.ComCommands.DosCommand(Nothing, "netsh.exe http add urlacl url=http://+:9090 user=Everyone")
-        Using main = Shown(New frmMain())
-            Dim tree = Find(Of TreeView)(main, "PortTreeView")
-            tree.SelectedNode = tree.Nodes(1)
+            tree.SelectedNode = tree.Nodes(2)
             Assert.Null(Click(Find(Of Button)(main, "cmdDeletePort")))
-            Assert.Equal({"Port 8080"}, tree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+            Assert.Equal({"Port 8080", "Port 9090"}, tree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
         End Using
     End Sub
 
