@@ -21,17 +21,16 @@ Public Class aiTCPServer
     ''' matching key or a failed write all give False.
     ''' </summary>
     Public Function SendDataByte(ByVal id As String, ByVal arrData As Byte()) As Boolean
-        Dim _id As String = id
         SendDataByte = False
         If tcpClientList.Count > 0 Then
-            Dim tcp As New aiTcpClient
+            Dim tcp As aiTcpClient
             ' With IsOnlyClient set or an empty id, the first listed client is used; otherwise the
             ' client whose clientId equals id.
-            If IsOnlyClient Or _id.Length <= 0 Then
+            If IsOnlyClient Or id.Length <= 0 Then
                 tcp = tcpClientList(0)
             Else
                 SyncLock listLock
-                    tcp = (tcpClientList.FindAll(Function(pre) pre.clientId = _id)).ToList.FirstOrDefault
+                    tcp = tcpClientList.Find(Function(pre) pre.clientId = id)
                 End SyncLock
             End If
             Try
@@ -63,8 +62,7 @@ Public Class aiTCPServer
     End Sub
 
     Private Sub self_DataReceivedByte(ByVal sender As Object, ByVal data() As Byte)
-        Dim client As aiTcpClient = CType(sender, aiTcpClient)
-        RaiseEvent DataReceivedByte(client, data)
+        RaiseEvent DataReceivedByte(sender, data)
     End Sub
 
     Public Sub CloseClient(clientId As String)

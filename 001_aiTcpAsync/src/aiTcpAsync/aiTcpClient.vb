@@ -71,7 +71,6 @@ Public Class aiTcpClient
     ''' reconnect.
     ''' </summary>
     Public Sub ConnectCreateFromServer(ByVal _tcpClient As System.Net.Sockets.TcpClient)
-        TCPClient = Nothing
         TCPClient = _tcpClient
         Dim connectClientThread As New Thread(New ThreadStart(AddressOf TcpReceiveThread))
         connectClientThread.SetApartmentState(ApartmentState.MTA)
@@ -84,9 +83,9 @@ Public Class aiTcpClient
                 ' With linger off, Close returns at once.
                 TCPClient.LingerState = New LingerOption(False, 0)
                 TCPClient.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.KeepAlive, True)
-                Dim keepAliveSetSuccess = GetTCPKeepAlive(TCPClient.Client, CULng(5000), CULng(2000))
+                GetTCPKeepAlive(TCPClient.Client, CULng(5000), CULng(2000))
                 _connectStatus = 1
-                Dim _tcpasync As IAsyncResult = TCPClient.GetStream.BeginRead(_arrClientData, 0, _maxBytes, AddressOf OnCompletedRead, Nothing)
+                TCPClient.GetStream.BeginRead(_arrClientData, 0, _maxBytes, AddressOf OnCompletedRead, Nothing)
                 RaiseEvent DeviceStatus(Me, True)
             Catch ex As Exception
                 _connectStatus = 2
@@ -123,10 +122,10 @@ Public Class aiTcpClient
             Try
                 TCPClient.LingerState = New LingerOption(False, 0)
                 TCPClient.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.KeepAlive, True)
-                Dim keepAliveSetSuccess = GetTCPKeepAlive(TCPClient.Client, CULng(5000), CULng(2000))
+                GetTCPKeepAlive(TCPClient.Client, CULng(5000), CULng(2000))
                 TCPClient.Connect(RemoteIP, RemotePort)
                 _connectStatus = 1
-                Dim _tcpasync As IAsyncResult = TCPClient.GetStream.BeginRead(_arrClientData, 0, _maxBytes, AddressOf OnCompletedRead, Nothing) 'TCPServer 讀到資料就寫入BUFFER
+                TCPClient.GetStream.BeginRead(_arrClientData, 0, _maxBytes, AddressOf OnCompletedRead, Nothing) 'TCPServer 讀到資料就寫入BUFFER
                 ' CloudData is queued before DeviceStatus(True), so it goes out ahead of anything
                 ' sent from that handler.
                 If CloudMode Then SendDataByte(CloudData)
@@ -164,7 +163,7 @@ Public Class aiTcpClient
                     Buffer.BlockCopy(_arrClientData, 0, receivedBytes, 0, iRx)
                     _incomingQueue.Enqueue(receivedBytes)
                     BeginProcessingIncoming()
-                    Dim _tcpasync As IAsyncResult = TCPClient.GetStream.BeginRead(_arrClientData, 0, _maxBytes, AddressOf OnCompletedRead, Nothing)
+                    TCPClient.GetStream.BeginRead(_arrClientData, 0, _maxBytes, AddressOf OnCompletedRead, Nothing)
                 End If
             Catch ex As Exception
                 _connectStatus = 0
@@ -262,7 +261,7 @@ Public Class aiTcpClient
 
             Dim outOptionValues As Byte() = BitConverter.GetBytes(0)
             ' Any exception from IOControl makes this function return False.
-            Dim iResult As Integer = socket.IOControl(IOControlCode.KeepAliveValues, inOptionValues, outOptionValues)
+            socket.IOControl(IOControlCode.KeepAliveValues, inOptionValues, outOptionValues)
         Catch ex As Exception
             Return False
         End Try
