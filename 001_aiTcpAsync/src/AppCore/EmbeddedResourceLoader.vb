@@ -1,5 +1,5 @@
 ' Stand-in: the real loader fetches strings that the code hides from a reader. This one hides
-' nothing and reveals nothing: every index gives String.Empty, so Resources2 gets an empty base
+' nothing and reveals nothing: every index gives String.Empty, so Resources gets an empty base
 ' name and ToString falls back to its default format.
 Namespace AppCore
     Friend Module EmbeddedResourceLoader
