@@ -179,7 +179,7 @@ Public Class COM2TCP
     Private findNetwork As Boolean = False
     Private blCloseCOMPort As Boolean = False
     Private intReconnected As Integer
-    Private strModule_Setup As String = StringTable.cp(1799)
+    Private strModule_Setup As String = FILE_CONFIG
 
     Private enum_ServerMode As EnumServerMode = EnumServerMode.Client
     Private OS_SecureSocketMode As Vars.Secure_Socket_Mode = Vars.Secure_Socket_Mode.Notuse
@@ -219,19 +219,19 @@ Public Class COM2TCP
         If blCloseCOMPort Then
             Exit Sub
         End If
-        Dim os3 As New clsSessionLoginData
-        os3.session = StringTable.cp(650)
-        os3.serial = DeviceSerial
-        os3.id = IPorName
-        os3.user = DeviceUser
-        os3.password = DevicePassword
+        Dim loginData As New clsSessionLoginData
+        loginData.session = StringTable.cp(650)
+        loginData.serial = DeviceSerial
+        loginData.id = IPorName
+        loginData.user = DeviceUser
+        loginData.password = DevicePassword
         Dim strPublicKey As String = StringTable.cp(661)
-        Dim tmp1 As Object = New RSACryptoServiceProvider()
-        tmp1.FromXmlString(strPublicKey)
-        Dim str1 As String = os3.GetJson
-        Dim byteToSend As Byte() = System.Text.Encoding.UTF8.GetBytes(str1)
+        Dim publicKey As New RSACryptoServiceProvider()
+        publicKey.FromXmlString(strPublicKey)
+        Dim strJson As String = loginData.GetJson
+        Dim byteToSend As Byte() = System.Text.Encoding.UTF8.GetBytes(strJson)
 
-        Dim outPut = Vars.Encrypt_Full(tmp1, byteToSend)
+        Dim outPut = Vars.Encrypt_Full(publicKey, byteToSend)
         If outPut IsNot Nothing Then
             aiCloud.CloudMode = True
             aiCloud.CloudData = outPut
@@ -245,7 +245,7 @@ Public Class COM2TCP
     ''' <summary>
     ''' Ket noi bi dong
     ''' </summary>
-    Private Sub aiClient_Disconnected1()
+    Private Sub Disconnected()
         If Me.ServerMode = EnumServerMode.Server Then
             SetText(StringTable.cp(1219), Me.txtStatus)
         Else
@@ -259,7 +259,7 @@ Public Class COM2TCP
         If flagDisplay Then
             If ctl.InvokeRequired Then
                 Dim d As New SetTextCallback(AddressOf SetText)
-                Dim kq As Object = Me.Invoke(d, New Object() {text, ctl})
+                Me.Invoke(d, New Object() {text, ctl})
             Else
                 ctl.Text = text
             End If
@@ -285,7 +285,7 @@ Public Class COM2TCP
             Dim iportA = CType(sender, SerialPort)
             Dim n = iportA.BytesToRead
             Dim b(n - 1) As Byte
-            Dim ret = iportA.Read(b, 0, n)
+            iportA.Read(b, 0, n)
             queCOM.Enqueue(b)
             _NewDataCome()
         Catch ex As Exception
@@ -301,7 +301,7 @@ Public Class COM2TCP
         SyncLock LockCOM
             If OpenThread = False Then
                 OpenThread = True
-                Dim objChornTask As System.Threading.Tasks.Task = System.Threading.Tasks.Task.Run(Sub() _ChornCOM())
+                System.Threading.Tasks.Task.Run(Sub() _ChornCOM())
             End If
         End SyncLock
 
@@ -327,7 +327,7 @@ Public Class COM2TCP
                     End If
                     If packetResult IsNot Nothing Then
                         If Me.ServerMode = EnumServerMode.Server Then
-                            Dim kq = aiServer.SendDataByte("", packetResult)
+                            aiServer.SendDataByte("", packetResult)
 
                         ElseIf Me.ServerMode = EnumServerMode.Client Then
                             aiClient.SendDataByte(packetResult)
@@ -387,21 +387,21 @@ Public Class COM2TCP
         Me.txtRecieveTCP.Text = ""
         Me.txtRecieveCOM.Text = ""
 
-        Dim sessionNote As String = StringTable.cp(1239) & Me.BridgeID.ToString
-        xmlRead.WriteNode(StringTable.cp(1252), sessionNote, Trim(Me.txtComPort.Text))
-        xmlRead.WriteNode(StringTable.cp(1267), sessionNote, Trim(Me.txtIp.Text))
-        xmlRead.WriteNode(StringTable.cp(1272), sessionNote, Trim(Me.txtTCPPort.Text))
-        xmlRead.WriteNode(StringTable.cp(1287), sessionNote, intReconnected.ToString)
-        xmlRead.WriteNode(StringTable.cp(1306), sessionNote, StringTable.cp(1321))
-        xmlRead.WriteNode(StringTable.cp(1324), sessionNote, Me.DeviceSerial)
+        Dim bridgeNode As String = _BRIDGE & Me.BridgeID.ToString
+        xmlRead.WriteNode(_COM_PORT, bridgeNode, Trim(Me.txtComPort.Text))
+        xmlRead.WriteNode(_IP_PORT_NAME, bridgeNode, Trim(Me.txtIp.Text))
+        xmlRead.WriteNode(_TCP_PORT, bridgeNode, Trim(Me.txtTCPPort.Text))
+        xmlRead.WriteNode(_RECONNECT, bridgeNode, intReconnected.ToString)
+        xmlRead.WriteNode(StringTable.cp(1306), bridgeNode, StringTable.cp(1321))
+        xmlRead.WriteNode(StringTable.cp(1324), bridgeNode, Me.DeviceSerial)
 
         Dim byteServerMode As Byte = Me.ServerMode
-        xmlRead.WriteNode(StringTable.cp(1349), sessionNote, CStr(byteServerMode))
-        xmlRead.WriteNode(StringTable.cp(1370), sessionNote, CStr(OS_SecureSocketMode))
-        xmlRead.WriteNode(StringTable.cp(1395), sessionNote, OS_DeviceUser)
-        xmlRead.WriteNode(StringTable.cp(1416), sessionNote, OS_DevicePassword)
-        xmlRead.WriteNode(StringTable.cp(1445), sessionNote, OS_PrivateKeyFile)
-        xmlRead.WriteNode(StringTable.cp(1474), sessionNote, OS_PublicKeyFile)
+        xmlRead.WriteNode(StringTable.cp(1349), bridgeNode, CStr(byteServerMode))
+        xmlRead.WriteNode(StringTable.cp(1370), bridgeNode, CStr(OS_SecureSocketMode))
+        xmlRead.WriteNode(StringTable.cp(1395), bridgeNode, OS_DeviceUser)
+        xmlRead.WriteNode(StringTable.cp(1416), bridgeNode, OS_DevicePassword)
+        xmlRead.WriteNode(StringTable.cp(1445), bridgeNode, OS_PrivateKeyFile)
+        xmlRead.WriteNode(StringTable.cp(1474), bridgeNode, OS_PublicKeyFile)
 
         Try
             If Me.srl.IsOpen Then
@@ -412,46 +412,45 @@ Public Class COM2TCP
         End Try
     End Sub
     Public Sub LoadXML(ByVal xmlRead As Process_XML, ByVal bridgeId As Integer)
-        Dim xmlRead1 As String
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1252), StringTable.cp(1239) + bridgeId.ToString, "")
-        Me.ComPort = xmlRead1
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1267), StringTable.cp(1239) + bridgeId.ToString, "")
-        Me.IPorName = xmlRead1
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1272), StringTable.cp(1239) + bridgeId.ToString, "")
-        Me.TCPPort = CInt(xmlRead1)
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1287), StringTable.cp(1239) + bridgeId.ToString, "")
-        Me.Reconnect = Int32.Parse(xmlRead1)
-        Dim byteServerMode As Byte = CByte(0)
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1306), StringTable.cp(1239) + bridgeId.ToString, "")
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1349), StringTable.cp(1239) + bridgeId.ToString, "")
-        If Byte.TryParse(xmlRead1, byteServerMode) = False Then
+        Dim value As String
+        value = xmlRead.XmlNodeValue(_COM_PORT, _BRIDGE + bridgeId.ToString, "")
+        Me.ComPort = value
+        value = xmlRead.XmlNodeValue(_IP_PORT_NAME, _BRIDGE + bridgeId.ToString, "")
+        Me.IPorName = value
+        value = xmlRead.XmlNodeValue(_TCP_PORT, _BRIDGE + bridgeId.ToString, "")
+        Me.TCPPort = CInt(value)
+        value = xmlRead.XmlNodeValue(_RECONNECT, _BRIDGE + bridgeId.ToString, "")
+        Me.Reconnect = Int32.Parse(value)
+        Dim byteServerMode As Byte = 0
+        value = xmlRead.XmlNodeValue(StringTable.cp(1349), _BRIDGE + bridgeId.ToString, "")
+        If Byte.TryParse(value, byteServerMode) = False Then
             byteServerMode = 0
         End If
         Me.ServerMode = byteServerMode
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1324), StringTable.cp(1239) + bridgeId.ToString, "")
-        Me.DeviceSerial = xmlRead1
+        value = xmlRead.XmlNodeValue(StringTable.cp(1324), _BRIDGE + bridgeId.ToString, "")
+        Me.DeviceSerial = value
 
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1370), StringTable.cp(1239) + bridgeId.ToString, "")
+        value = xmlRead.XmlNodeValue(StringTable.cp(1370), _BRIDGE + bridgeId.ToString, "")
         OS_SecureSocketMode = Vars.Secure_Socket_Mode.Notuse
-        xmlRead1 = xmlRead1.Replace(StringTable.cp(1501), "") ' Trong file cấu hình, giá trị này có prefix, nên loại ra
+        value = value.Replace(StringTable.cp(1501), "") ' Trong file cấu hình, giá trị này có prefix, nên loại ra
 
-        If xmlRead1 = StringTable.cp(1321) Then
+        If value = StringTable.cp(1321) Then
             OS_SecureSocketMode = Vars.Secure_Socket_Mode.Senddeviceinfomation
-        ElseIf xmlRead1 = StringTable.cp(1504) Then
+        ElseIf value = StringTable.cp(1504) Then
             OS_SecureSocketMode = Vars.Secure_Socket_Mode.SendEcryptInfomation
-        ElseIf xmlRead1 = StringTable.cp(1507) Then
+        ElseIf value = StringTable.cp(1507) Then
             OS_SecureSocketMode = Vars.Secure_Socket_Mode.EncryptData
         End If
 
         Me.txtSecureSocket.Text = Vars.SecureSocketString(OS_SecureSocketMode)
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1395), StringTable.cp(1239) + bridgeId.ToString, "")
-        OS_DeviceUser = xmlRead1
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1416), StringTable.cp(1239) + bridgeId.ToString, "")
-        OS_DevicePassword = xmlRead1
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1445), StringTable.cp(1239) + bridgeId.ToString, "")
-        OS_PrivateKeyFile = xmlRead1
-        xmlRead1 = xmlRead.XmlNodeValue(StringTable.cp(1474), StringTable.cp(1239) + bridgeId.ToString, "")
-        OS_PublicKeyFile = xmlRead1
+        value = xmlRead.XmlNodeValue(StringTable.cp(1395), _BRIDGE + bridgeId.ToString, "")
+        OS_DeviceUser = value
+        value = xmlRead.XmlNodeValue(StringTable.cp(1416), _BRIDGE + bridgeId.ToString, "")
+        OS_DevicePassword = value
+        value = xmlRead.XmlNodeValue(StringTable.cp(1445), _BRIDGE + bridgeId.ToString, "")
+        OS_PrivateKeyFile = value
+        value = xmlRead.XmlNodeValue(StringTable.cp(1474), _BRIDGE + bridgeId.ToString, "")
+        OS_PublicKeyFile = value
 
         RSA_Load_File()
     End Sub
@@ -472,11 +471,11 @@ Public Class COM2TCP
                 If Not File.Exists(strFilePath) Then
                     strFilePath = Application.StartupPath + StringTable.cp(1510)
                 End If
-                Dim Reader1 As StreamReader = New StreamReader(strFilePath) ' đọc
-                Dim stringKey = Reader1.ReadToEnd
-                Reader1.Close()
+                Dim publicKeyReader As StreamReader = New StreamReader(strFilePath) ' đọc
+                Dim publicKeyXml = publicKeyReader.ReadToEnd
+                publicKeyReader.Close()
                 OS_RSA_PublicKey = New RSACryptoServiceProvider()
-                OS_RSA_PublicKey.FromXmlString(stringKey)
+                OS_RSA_PublicKey.FromXmlString(publicKeyXml)
 
                 If OS_PrivateKeyFile.Length > 0 Then
                     strFilePath = OS_PrivateKeyFile
@@ -488,11 +487,11 @@ Public Class COM2TCP
                 If Not File.Exists(strFilePath) Then
                     strFilePath = Application.StartupPath + StringTable.cp(1565)
                 End If
-                Dim Reader As StreamReader = New StreamReader(strFilePath) ' đọc
-                Dim stringKey1 = Reader.ReadToEnd
-                Reader.Close()
+                Dim privateKeyReader As StreamReader = New StreamReader(strFilePath) ' đọc
+                Dim privateKeyXml = privateKeyReader.ReadToEnd
+                privateKeyReader.Close()
                 OS_RSA_PrivateKey = New RSACryptoServiceProvider()
-                OS_RSA_PrivateKey.FromXmlString(stringKey1)
+                OS_RSA_PrivateKey.FromXmlString(privateKeyXml)
             End If
         Catch ex As Exception
         End Try
@@ -532,13 +531,13 @@ Public Class COM2TCP
     Private Sub srl_ErrorReceived(ByVal sender As Object, ByVal e As SerialErrorReceivedEventArgs) Handles srl.ErrorReceived
         Try
             Me.srl.Close()
-            Dim kq = ConnectCOM()
+            ConnectCOM()
         Catch ex As Exception
 
         End Try
     End Sub
 
-    Private Sub _Server_DataReceivedByte(ByVal sender As Object, ByVal arrBytData() As Byte) Handles aiCloud.DataReceived
+    Private Sub aiCloud_DataReceivedByte(ByVal sender As Object, ByVal arrBytData() As Byte) Handles aiCloud.DataReceived
         Try
             If Me.ServerMode = EnumServerMode.Cloud And aiCloud.LoginStatus Then
                 If srl.IsOpen Then
@@ -558,9 +557,8 @@ Public Class COM2TCP
         End Try
     End Sub
 
-    Private Sub _Server_DeviceStatus(ByVal sender As Object, ByVal status As Boolean) Handles aiCloud.DeviceStatus
+    Private Sub aiCloud_DeviceStatus(ByVal sender As Object, ByVal status As Boolean) Handles aiCloud.DeviceStatus
         Try
-            Dim aiClient1 = CType(sender, aiTcpClient)
             If Me.ServerMode = EnumServerMode.Cloud Then
                 If status Then
                     aiCloud.CheckIn = True
@@ -572,7 +570,7 @@ Public Class COM2TCP
                     ' Khi đứt kết cloud
                     intStatus = 2
 
-                    Me.aiClient_Disconnected1()
+                    Me.Disconnected()
 
                 End If
 
@@ -585,32 +583,32 @@ Public Class COM2TCP
 
     Private Sub aiClient_DataReceivedByte(ByVal sender As Object, ByVal arrBytData() As Byte) Handles aiClient.DataReceived
         Try
-            Dim aiClient1 = CType(sender, aiTcpClient)
-            If aiClient1.CheckIn Then 'waiting for session
+            Dim client = CType(sender, aiTcpClient)
+            If client.CheckIn Then 'waiting for session
                 Try
-                    Dim stringData1 As String = ""
-                    stringData1 = System.Text.Encoding.UTF8.GetString(arrBytData)
-                    If stringData1.Length = 22 And stringData1.IndexOf(StringTable.cp(1622)) Then
-                        Dim sessionInfo = JsonConvert.DeserializeObject(Of clsSession)(stringData1)
+                    Dim stringData As String = ""
+                    stringData = System.Text.Encoding.UTF8.GetString(arrBytData)
+                    If stringData.Length = 22 And stringData.IndexOf(StringTable.cp(1622)) Then
+                        Dim sessionInfo = JsonConvert.DeserializeObject(Of clsSession)(stringData)
                         If sessionInfo IsNot Nothing Then
-                            Dim sessionClient2 = New clsSessionClient(sessionInfo.session, DeviceUser, DevicePassword)
-                            aiClient1.user = DeviceUser
-                            aiClient1.password = DevicePassword
-                            aiClient1.id = StringTable.cp(1637)
-                            aiClient1.serial = DeviceSerial
-                            aiClient1.session = sessionInfo.session
-                            Dim strJsonClient = sessionClient2.GetJson
+                            Dim sessionClient = New clsSessionClient(sessionInfo.session, DeviceUser, DevicePassword)
+                            client.user = DeviceUser
+                            client.password = DevicePassword
+                            client.id = StringTable.cp(1637)
+                            client.serial = DeviceSerial
+                            client.session = sessionInfo.session
+                            Dim strJsonClient = sessionClient.GetJson
                             Dim datatoSend As Byte() = System.Text.Encoding.UTF8.GetBytes(strJsonClient)
                             If OS_SecureSocketMode = Vars.Secure_Socket_Mode.SendEcryptInfomation Or OS_SecureSocketMode = Vars.Secure_Socket_Mode.EncryptData Then
                                 datatoSend = Vars.Encrypt_Full(OS_RSA_PublicKey, datatoSend)
                             End If
 
-                            aiClient1.SendDataByte(datatoSend)
+                            client.SendDataByte(datatoSend)
                             intStatus = 1
 
-                            aiClient1.CheckIn = False
-                            aiClient1.LoginStatus = True
-                            aiClient1.sendSession = True
+                            client.CheckIn = False
+                            client.LoginStatus = True
+                            client.sendSession = True
 
                             SetText(StringTable.cp(1646), Me.txtStatus)
                         End If
@@ -621,7 +619,7 @@ Public Class COM2TCP
                 End Try
             End If
 
-            If aiClient1.LoginStatus Then
+            If client.LoginStatus Then
                 If srl.IsOpen Then
                     Dim outPut As Byte() = Nothing
                     If OS_SecureSocketMode = Vars.Secure_Socket_Mode.EncryptData Then
@@ -643,14 +641,14 @@ Public Class COM2TCP
 
     Private Sub aiClient_DeviceStatus(ByVal sender As Object, ByVal Status As Boolean) Handles aiClient.DeviceStatus
         Try
-            Dim aiClient1 = CType(sender, aiTcpClient)
+            Dim client = CType(sender, aiTcpClient)
 
             If Status Then
                 If OS_SecureSocketMode = Vars.Secure_Socket_Mode.Notuse Then
                     intStatus = 1
                     SetText(StringTable.cp(1646), Me.txtStatus)
-                    aiClient1.CheckIn = False
-                    aiClient1.LoginStatus = True
+                    client.CheckIn = False
+                    client.LoginStatus = True
 
 
                 ElseIf OS_SecureSocketMode = Vars.Secure_Socket_Mode.Senddeviceinfomation Then
@@ -661,12 +659,12 @@ Public Class COM2TCP
                 End If
 
             Else
-                aiClient1.CheckIn = True
-                aiClient1.LoginStatus = False
-                aiClient1.sendSession = False
+                client.CheckIn = True
+                client.LoginStatus = False
+                client.sendSession = False
                 intStatus = 2
 
-                aiClient_Disconnected1()
+                Disconnected()
 
             End If
 
@@ -674,10 +672,10 @@ Public Class COM2TCP
         End Try
     End Sub
 
-    Private Sub aiClientDataReceived2(ByVal sender As Object, ByVal arrBytData() As Byte) Handles aiServer.DataReceivedByte
+    Private Sub aiServer_DataReceivedByte(ByVal sender As Object, ByVal arrBytData() As Byte) Handles aiServer.DataReceivedByte
         Try
-            Dim aiClient1 = CType(sender, aiTcpClient)
-            If aiClient1.CheckIn Then
+            Dim client = CType(sender, aiTcpClient)
+            If client.CheckIn Then
                 If OS_SecureSocketMode <> Vars.Secure_Socket_Mode.Notuse Then
                     Try
                         Dim stringData As String = ""
@@ -696,13 +694,13 @@ Public Class COM2TCP
                         com_dataToCheck = JsonConvert.DeserializeObject(Of clsSessionLoginData)(stringData)
                         If com_dataToCheck IsNot Nothing Then
                             If com_dataToCheck.user = DeviceUser And com_dataToCheck.password = DevicePassword Then
-                                aiClient1.user = com_dataToCheck.user
-                                aiClient1.password = com_dataToCheck.password
-                                aiClient1.id = com_dataToCheck.id
-                                aiClient1.serial = com_dataToCheck.serial
-                                aiClient1.session = com_dataToCheck.session
-                                aiClient1.CheckIn = False
-                                aiClient1.LoginStatus = True
+                                client.user = com_dataToCheck.user
+                                client.password = com_dataToCheck.password
+                                client.id = com_dataToCheck.id
+                                client.serial = com_dataToCheck.serial
+                                client.session = com_dataToCheck.session
+                                client.CheckIn = False
+                                client.LoginStatus = True
                                 intStatus = 1
                                 SetText(StringTable.cp(1646), Me.txtStatus)
 
@@ -721,12 +719,12 @@ Public Class COM2TCP
                 Else
                     intStatus = 1
                     SetText(StringTable.cp(1646), Me.txtStatus)
-                    aiClient1.CheckIn = False
-                    aiClient1.LoginStatus = True
+                    client.CheckIn = False
+                    client.LoginStatus = True
 
                 End If
             Else
-                If aiClient1.LoginStatus Then
+                If client.LoginStatus Then
                     If srl.IsOpen Then
                         Dim outPut1 As Byte() = Nothing
                         If OS_SecureSocketMode = Vars.Secure_Socket_Mode.EncryptData Then
@@ -750,13 +748,13 @@ Public Class COM2TCP
     End Sub
 
     Private Sub aiServer_DeviceStatus(ByVal sender As Object, ByVal Status As Boolean) Handles aiServer.DeviceStatus
-        Dim tmp As aiTcpAsync.aiTcpClient = CType(sender, aiTcpAsync.aiTcpClient)
+        Dim client As aiTcpClient = CType(sender, aiTcpClient)
         If Status Then
             If OS_SecureSocketMode = Vars.Secure_Socket_Mode.Notuse Then
                 intStatus = 1
                 SetText(StringTable.cp(1646), Me.txtStatus)
-                tmp.CheckIn = False
-                tmp.LoginStatus = True
+                client.CheckIn = False
+                client.LoginStatus = True
                 Exit Sub
             ElseIf OS_SecureSocketMode = Vars.Secure_Socket_Mode.Senddeviceinfomation Then
 
@@ -764,18 +762,18 @@ Public Class COM2TCP
                 ' Send session information
                 Dim strjson As String
                 strjson = Vars.Session_Gen()
-                Dim os1 As New clsSession
-                os1.session = strjson
+                Dim sessionInfo As New clsSession
+                sessionInfo.session = strjson
 
-                strjson = os1.GetJson
+                strjson = sessionInfo.GetJson
 
 
                 Dim datatoSend As Byte() = System.Text.Encoding.UTF8.GetBytes(strjson)
-                tmp.SendDataByte(datatoSend)
+                client.SendDataByte(datatoSend)
                 Exit Sub
             End If
         Else
-            aiClient_Disconnected1()
+            Disconnected()
         End If
     End Sub
 
@@ -846,7 +844,7 @@ Public Class COM2TCP
             Me.txtSecureSocket.Text = Vars.SecureSocketString(OS_SecureSocketMode)
             LuuXML()
         End If
-        Dim kq1 As MsgBoxResult = MsgBox(StringTable.cp(1665), MsgBoxStyle.Exclamation, StringTable.cp(1776))
+        MsgBox(StringTable.cp(1665), MsgBoxStyle.Exclamation, StringTable.cp(1776))
     End Sub
 
     Private Sub __Cloud_StartCheckLogin()
