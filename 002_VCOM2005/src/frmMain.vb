@@ -73,7 +73,7 @@ Public Class frmMain
             CMS(i).BridgeID = i + 1
             CMS(i).LoadXML(ps, i + 1)
             CMS(i).flagDisplay = False
-            Dim asd As Boolean = CMS(i).ConnectCOM()
+            CMS(i).ConnectCOM()
             ' A ServerMode other than these three leaves only the COM side opened.
             If CMS(i).ServerMode = EnumServerMode.Server Then
                 CMS(i).ServerListen()
@@ -91,7 +91,7 @@ Public Class frmMain
 
         ' The tool must not run beside the service, so it exits when the service is running.
         If ServicesStatus() Then
-            Dim asa = MsgBox("Dịch vụ phải ở trạng thái dừng! (Stop Service before running this program)", MsgBoxStyle.Information, "VComConfig")
+            MsgBox("Dịch vụ phải ở trạng thái dừng! (Stop Service before running this program)", MsgBoxStyle.Information, "VComConfig")
             Application.Exit()
             Exit Sub
         End If
@@ -102,7 +102,7 @@ Public Class frmMain
         Dim numOfB As String = ""
         numOfB = ps.XmlNodeValue(_CONFIG, _NUMBER_OF_BRIDGE, "")
         If numOfB = "" Then
-            Dim asa = MsgBox("No configuration!", MsgBoxStyle.Critical, "VComConfig")
+            MsgBox("No configuration!", MsgBoxStyle.Critical, "VComConfig")
             Me.Close()
         Else
             Try
@@ -118,8 +118,8 @@ Public Class frmMain
         ' Only administrators get the COM list and the URL reservation tree filled. Other users
         ' see empty lists and disabled controls.
         If bAdmin Then   'Co quyen admin
-            cmdAddport_Click()
-            cmdSystray_Click()
+            LoadComPorts()
+            LoadPortTree()
         End If
         txtPortTCP.Visible = False
         cmdAddport.Enabled = bAdmin
@@ -140,7 +140,7 @@ Public Class frmMain
             CMS(i).Height = 36
             Pannel.Controls.Add(CMS(i))
             CMS(i).Enabled = bAdmin
-            Dim asd As Boolean = CMS(i).ConnectCOM()
+            CMS(i).ConnectCOM()
             If CMS(i).ServerMode = EnumServerMode.Server Then
                 CMS(i).ServerListen()
             ElseIf CMS(i).ServerMode = EnumServerMode.Client Then
@@ -157,16 +157,11 @@ Public Class frmMain
         ' Returns True only when the UCMServer service reports Running. Any other status, or an
         ' exception such as the service not being installed, gives False.
         Try
-            Dim asd As String = "UCMServer"
-            Using sc = New ServiceController(asd)
+            Using sc = New ServiceController("UCMServer")
                 Dim t As ServiceControllerStatus = sc.Status
                 Select Case t
                     Case ServiceControllerStatus.Running
-                        Try
-                            Return True
-                        Catch ex As Exception
-
-                        End Try
+                        Return True
                 End Select
             End Using
 
@@ -176,35 +171,34 @@ Public Class frmMain
         Return False
     End Function
     '--------------------------------------------------------------------------------------------------------
-    Private Sub cmdSystray_Click()
+    Private Sub LoadPortTree()
         Try
             Dim stmCmd As String = "netsh.exe http show urlacl"
-            Dim strDir As List(Of String) = New List(Of String)
-            strDir = ComCommands.DosCommand(Me, stmCmd)
+            Dim lines As List(Of String) = ComCommands.DosCommand(Me, stmCmd)
             PortTreeView.Nodes.Clear()
             Dim selected As TreeNode
             Dim indexOfPort As Integer
 
             selected = New TreeNode
             indexOfPort = 0
-            If strDir.Count > 0 Then
+            If lines.Count > 0 Then
 
-                For i As Integer = 0 To strDir.Count - 1
+                For i As Integer = 0 To lines.Count - 1
                     ' Lines from netsh whose first token starts with "Port" become top-level
                     ' nodes. Every line, including those, then adds a child to the newest
                     ' top-level node.
-                    Dim strMing() As String = strDir(i).Trim.Split(" "c)
-                    If strMing(0).Substring(0, 4) = "Port" Then
-                        strMing(0) = strMing(0).Substring(4, strMing(0).Length - 4)
-                        Dim tn = PortTreeView.Nodes.Add("Port " & strMing(0) & "")
+                    Dim parts() As String = lines(i).Trim.Split(" "c)
+                    If parts(0).Substring(0, 4) = "Port" Then
+                        parts(0) = parts(0).Substring(4, parts(0).Length - 4)
+                        PortTreeView.Nodes.Add("Port " & parts(0) & "")
 
                     End If
                     indexOfPort = PortTreeView.Nodes.Count
                     selected = PortTreeView.Nodes(indexOfPort - 1)
 
                     ' The child text is the second space-separated token, up to its first comma.
-                    strMing = strMing(1).Split(","c)
-                    Dim sn1 = selected.Nodes.Add(strMing(0))
+                    parts = parts(1).Split(","c)
+                    selected.Nodes.Add(parts(0))
                 Next
 
             End If
@@ -241,10 +235,10 @@ Public Class frmMain
                 Exit Sub
             End If
             link = "netsh.exe http add urlacl url=http://+:" & cboComport.Text & "/MYUSERNAME user=""Everyone""" & txtPortTCP.Text & ""
-            Dim res As List(Of String) = ComCommands.DosCommand(Me, link)
+            ComCommands.DosCommand(Me, link)
             ' Both lists are reloaded so they reflect what netsh just changed.
-            cmdSystray_Click()
-            cmdAddport_Click()
+            LoadPortTree()
+            LoadComPorts()
             Exit Sub
 
         End If
@@ -267,7 +261,7 @@ Public Class frmMain
         Return exists
     End Function
     '----------------------------------------------------------------------------
-    Private Sub cmdAddport_Click()
+    Private Sub LoadComPorts()
         Try
             Dim Values() As String
             Values = System.IO.Ports.SerialPort.GetPortNames
@@ -281,7 +275,7 @@ Public Class frmMain
                 Dim j As Integer
                 For j = 1 To 10
                     _port = "COM" & j.ToString
-                    Dim aaa As Integer = cboComport.Items.Add(_port)
+                    cboComport.Items.Add(_port)
                 Next
 
             Else
@@ -298,7 +292,7 @@ Public Class frmMain
                         existed = True
                     Next
                     If existed Then
-                        Dim aaa As Integer = cboComport.Items.Add(_port)
+                        cboComport.Items.Add(_port)
                         numx = numx + 1
                     End If
 
@@ -330,15 +324,15 @@ Public Class frmMain
                 MsgBox("Chọn gián để huỷ bind. (Select Bind)", MsgBoxStyle.Information, "VComConfig")
                 Exit Sub
             End Try
-            ' A port node of the tree reads "Port " and the port number, as cmdSystray_Click adds it.
+            ' A port node of the tree reads "Port " and the port number, as LoadPortTree adds it.
             If stValue.Length >= 6 Then
                 If stValue.Substring(0, 5) = "Port " Then
                     intValue = Integer.Parse(stValue.Substring(5))
                     If intValue >= 0 Then
                         delCommand = "netsh.exe http delete urlacl url=http://+:" & intValue.ToString
-                        Dim chamcham As List(Of String) = ComCommands.DosCommand(Me, delCommand)
-                        cmdSystray_Click()
-                        cmdAddport_Click()
+                        ComCommands.DosCommand(Me, delCommand)
+                        LoadPortTree()
+                        LoadComPorts()
                         Exit Sub
                     End If
                 End If
@@ -390,7 +384,6 @@ Public Class frmMain
         ps.WriteNode(_TCP_PORT, sdt, "8080")
         ps.WriteNode(_RECONNECT, sdt, "3")
         ps.WriteNode(_KEY, sdt, "E")
-        ps.WriteNode(_FIRSTLINE, sdt, "E")
         ps.WriteNode(_FIRSTLINE, sdt, "E")
         ps.WriteNode(_CLIENT_MODE, sdt, "")
     End Sub
