@@ -63,10 +63,9 @@ Public Class frmSetup
             _ComPort = txtComPort.Text
 
             'TCP port number
-            Dim res As Boolean
             ' A failed parse sets _TCPPort to 0, so empty or non-numeric text fails the range
             ' check. MaxLength 5 still allows up to 99999.
-            res = Integer.TryParse(txtTcpPort_DevicePort.Text, _TCPPort)
+            Integer.TryParse(txtTcpPort_DevicePort.Text, _TCPPort)
             If _TCPPort <= 0 Or _TCPPort > 65535 Then
                 MsgBox("Invalid data. Enter valid data.", MsgBoxStyle.OkOnly, "Error")
                 Return
@@ -80,7 +79,7 @@ Public Class frmSetup
             _IPorName = txtIPOrName_DeviceID.Text
 
             'Reconnect
-            res = Integer.TryParse(txtReconnect.Text, _Reconnect)
+            Integer.TryParse(txtReconnect.Text, _Reconnect)
             ' A failed parse gives 0, which is then raised to the minimum of 3.
             If _Reconnect < 3 Then _Reconnect = 3
 
