@@ -541,12 +541,12 @@ Public Class COM2TCP
         Try
             If Me.ServerMode = EnumServerMode.Cloud And aiCloud.LoginStatus Then
                 If srl.IsOpen Then
-                    Dim outPut1 = arrBytData
+                    Dim outPut = arrBytData
                     If OS_SecureSocketMode = Vars.Secure_Socket_Mode.EncryptData Then
-                        outPut1 = Vars.Decrypt(OS_RSA_PrivateKey, arrBytData)
+                        outPut = Vars.Decrypt(OS_RSA_PrivateKey, arrBytData)
                     End If
-                    If outPut1 IsNot Nothing Then
-                        srl.Write(outPut1, 0, outPut1.Length)
+                    If outPut IsNot Nothing Then
+                        srl.Write(outPut, 0, outPut.Length)
                     End If
                 End If
                 If RecieveTCP > 1000000 Then RecieveTCP = arrBytData.Length Else RecieveTCP += arrBytData.Length
@@ -562,8 +562,8 @@ Public Class COM2TCP
             If Me.ServerMode = EnumServerMode.Cloud Then
                 If status Then
                     aiCloud.CheckIn = True
-                    Dim t1 As Thread = New Thread(AddressOf __Cloud_StartCheckLogin)
-                    t1.Start()
+                    Dim t As Thread = New Thread(AddressOf __Cloud_StartCheckLogin)
+                    t.Start()
                 Else
                     aiCloud.CheckIn = False
                     aiCloud.LoginStatus = False
@@ -726,14 +726,14 @@ Public Class COM2TCP
             Else
                 If client.LoginStatus Then
                     If srl.IsOpen Then
-                        Dim outPut1 As Byte() = Nothing
+                        Dim outPut As Byte() = Nothing
                         If OS_SecureSocketMode = Vars.Secure_Socket_Mode.EncryptData Then
-                            outPut1 = Vars.Decrypt(OS_RSA_PrivateKey, arrBytData)
+                            outPut = Vars.Decrypt(OS_RSA_PrivateKey, arrBytData)
                         Else
-                            outPut1 = arrBytData
+                            outPut = arrBytData
                         End If
-                        If outPut1 IsNot Nothing Then
-                            srl.Write(outPut1, 0, outPut1.Length)
+                        If outPut IsNot Nothing Then
+                            srl.Write(outPut, 0, outPut.Length)
                         End If
 
                     End If

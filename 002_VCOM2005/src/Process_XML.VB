@@ -234,15 +234,15 @@ Public Module Vars
         Using rng As New Security.Cryptography.RNGCryptoServiceProvider
             rng.GetBytes(Bytes)
         End Using
-        Dim tmp As String = ""
-        Dim tmp1 As String
+        Dim session As String = ""
+        Dim hexByte As String
         For i = 0 To Bytes.Length - 1
-            tmp1 = Hex(Bytes(i))
-            If tmp1.Length < 2 Then
-                tmp1 = 0 & tmp1
+            hexByte = Hex(Bytes(i))
+            If hexByte.Length < 2 Then
+                hexByte = 0 & hexByte
             End If
-            tmp = tmp & tmp1
+            session = session & hexByte
         Next
-        Return tmp
+        Return session
     End Function
 End Module
