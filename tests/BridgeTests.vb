@@ -51,6 +51,8 @@ Public Class BridgeTests
             remote.Close()
             Dim again = listener.AcceptTcpClientAsync()
             Assert.True(again.Wait(15000))
+            Send(again.Result, "greet")
+            Assert.Equal("greet", pty.Receive(5))
             pty.Send("again")
             again.Result.ReceiveTimeout = 5000
             Assert.Equal("again", ReceiveText(again.Result, 5))

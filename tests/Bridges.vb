@@ -11,10 +11,19 @@ Imports VCOM2005
 ''' </summary>
 Public Module Bridges
 
-    ''' <summary>Loads bridge 1 of the config and starts it, as frmMain does for each bridge.</summary>
+    ''' <summary>
+    ''' Loads bridge 1 of the config and starts it, as frmMain does for each bridge. The row is shown
+    ''' by a window whose message loop runs on a thread of its own, as in the program, so what the
+    ''' bridge shows waits on that loop.
+    ''' </summary>
     Public Function StartBridge(ParamArray bridges() As String) As COM2TCP
         WriteConfig(bridges)
         Dim row As New COM2TCP()
+        Dim window As New Form()
+        window.Controls.Add(row)
+        Dim ui As New Thread(Sub() Application.Run(window)) With {.IsBackground = True}
+        ui.Start()
+        WaitUntil(Function() row.IsHandleCreated)
         row.BridgeID = 1
         row.LoadXML(New Process_XML(ConfigPath), 1)
         row.ConnectCOM()

@@ -125,11 +125,11 @@ Public Class aiTcpClient
                 GetTCPKeepAlive(TCPClient.Client, CULng(5000), CULng(2000))
                 TCPClient.Connect(RemoteIP, RemotePort)
                 _connectStatus = 1
-                TCPClient.GetStream.BeginRead(_arrClientData, 0, _maxBytes, AddressOf OnCompletedRead, Nothing) 'TCPServer 讀到資料就寫入BUFFER
                 ' CloudData is queued before DeviceStatus(True), so it goes out ahead of anything
-                ' sent from that handler.
+                ' sent from that handler; the handler has run before the first read.
                 If CloudMode Then SendDataByte(CloudData)
                 RaiseEvent DeviceStatus(Me, True)
+                TCPClient.GetStream.BeginRead(_arrClientData, 0, _maxBytes, AddressOf OnCompletedRead, Nothing) 'TCPServer 讀到資料就寫入BUFFER
             Catch ex As Exception
                 _connectStatus = 2
             End Try
