@@ -19,7 +19,9 @@ Public Class BridgeTests
             Assert.True(WaitUntil(Function() row.RecieveCOM = 8 AndAlso row.RecieveTCP = 8))
 
             Dim second = Connect(9311)
+            Send(second, "at once")
             Assert.Equal(0, first.GetStream().Read(New Byte(0) {}, 0, 1))
+            Assert.Equal("at once", pty.Receive(7))
             pty.Send("to second")
             Assert.Equal("to second", ReceiveText(second, 9))
         End Using

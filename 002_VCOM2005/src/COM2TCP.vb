@@ -723,7 +723,8 @@ Public Class COM2TCP
                     client.LoginStatus = True
 
                 End If
-            Else
+            End If
+            If Not client.CheckIn Then
                 If client.LoginStatus Then
                     If srl.IsOpen Then
                         Dim outPut As Byte() = Nothing
