@@ -9,7 +9,8 @@ Public Class BridgeTests
 
     <Fact>
     Public Sub ServerModeCarriesBytesBothWaysAndASecondClientReplacesTheFirst()
-        Using pty As New Pty("COM31"), row = StartBridge(Bridge(1, "COM31", "", 9311, COM2TCP.EnumServerMode.Server))
+        Using pty As New Pty("COM31"), window = StartBridge(Bridge(1, "COM31", "", 9311, COM2TCP.EnumServerMode.Server))
+            Dim row = window.Row
             Dim first = Connect(9311)
             Assert.True(WaitUntil(Function() row.Trangthai = 1))
             pty.Send("from com")
@@ -31,8 +32,8 @@ Public Class BridgeTests
     Public Sub AServerBridgeOnAPortInUseSaysSo()
         Dim other As New TcpListener(IPAddress.Any, 9317)
         other.Start()
-        Using pty As New Pty("COM37"), row = StartBridge(Bridge(1, "COM37", "", 9317, COM2TCP.EnumServerMode.Server))
-            Assert.Equal("Khong mo cong TCP", Find(Of TextBox)(row, "txtStatus").Text)
+        Using pty As New Pty("COM37"), window = StartBridge(Bridge(1, "COM37", "", 9317, COM2TCP.EnumServerMode.Server))
+            Assert.Equal("Khong mo cong TCP", Find(Of TextBox)(window.Row, "txtStatus").Text)
         End Using
         other.Stop()
     End Sub
@@ -41,7 +42,8 @@ Public Class BridgeTests
     Public Sub ClientModeCarriesBytesBothWaysAndConnectsAgainAfterADrop()
         Dim listener As New TcpListener(IPAddress.Loopback, 9312)
         listener.Start()
-        Using pty As New Pty("COM32"), row = StartBridge(Bridge(1, "COM32", "127.0.0.1", 9312, COM2TCP.EnumServerMode.Client))
+        Using pty As New Pty("COM32"), window = StartBridge(Bridge(1, "COM32", "127.0.0.1", 9312, COM2TCP.EnumServerMode.Client))
+            Dim row = window.Row
             Dim remote = listener.AcceptTcpClient()
             remote.ReceiveTimeout = 5000
             Assert.True(WaitUntil(Function() row.Trangthai = 1))
@@ -64,7 +66,8 @@ Public Class BridgeTests
 
     <Fact>
     Public Sub LoginJsonIsAcceptedOnlyWithTheBridgesUserAndPassword()
-        Using pty As New Pty("COM33"), row = StartBridge(Bridge(1, "COM33", "", 9313, COM2TCP.EnumServerMode.Server, "cp1321", "ann", "secret"))
+        Using pty As New Pty("COM33"), window = StartBridge(Bridge(1, "COM33", "", 9313, COM2TCP.EnumServerMode.Server, "cp1321", "ann", "secret"))
+            Dim row = window.Row
             Dim intruder = Connect(9313)
             Send(intruder, New clsSessionLoginData With {.user = "ann", .password = "wrong"}.GetJson())
             Threading.Thread.Sleep(500)
@@ -84,7 +87,8 @@ Public Class BridgeTests
     <Fact>
     Public Sub EncryptedModeSendsASessionTakesAnRsaLoginAndEncryptsTheDataBothWays()
         Dim keys = NewKeyFiles()
-        Using pty As New Pty("COM34"), row = StartBridge(Bridge(1, "COM34", "", 9314, COM2TCP.EnumServerMode.Server, "cp1507", "ann", "secret", keys(0), keys(1)))
+        Using pty As New Pty("COM34"), window = StartBridge(Bridge(1, "COM34", "", 9314, COM2TCP.EnumServerMode.Server, "cp1507", "ann", "secret", keys(0), keys(1)))
+            Dim row = window.Row
             Dim tcp = Connect(9314)
             Dim session = JsonConvert.DeserializeObject(Of clsSession)(ReceiveText(tcp, 22)).session
             Dim login = New clsSessionClient(session, "ann", "secret").GetJson()
@@ -118,7 +122,7 @@ Public Class BridgeTests
         Dim keys = NewKeyFiles()
         Dim listener As New TcpListener(IPAddress.Loopback, 9315)
         listener.Start()
-        Using pty As New Pty("COM35"), row = StartBridge(Bridge(1, "COM35", "127.0.0.1", 9315, COM2TCP.EnumServerMode.Client, "cp1507", "ann", "secret", keys(0), keys(1)))
+        Using pty As New Pty("COM35"), window = StartBridge(Bridge(1, "COM35", "127.0.0.1", 9315, COM2TCP.EnumServerMode.Client, "cp1507", "ann", "secret", keys(0), keys(1)))
             Dim remote = listener.AcceptTcpClient()
             remote.ReceiveTimeout = 5000
             Send(remote, "{""session"":""0A1B2C3D""}")

@@ -12,27 +12,23 @@ Imports VCOM2005
 Public Module Bridges
 
     ''' <summary>
-    ''' Loads bridge 1 of the config and starts it, as frmMain does for each bridge. The row is shown
-    ''' by a window whose message loop runs on a thread of its own, as in the program, so what the
-    ''' bridge shows waits on that loop.
+    ''' Loads bridge 1 of the config and starts it, as frmMain does for each bridge, on the thread of
+    ''' the row's window.
     ''' </summary>
-    Public Function StartBridge(ParamArray bridges() As String) As COM2TCP
+    Public Function StartBridge(ParamArray bridges() As String) As BridgeWindow
         WriteConfig(bridges)
-        Dim row As New COM2TCP()
-        Dim window As New Form()
-        window.Controls.Add(row)
-        Dim ui As New Thread(Sub() Application.Run(window)) With {.IsBackground = True}
-        ui.Start()
-        WaitUntil(Function() row.IsHandleCreated)
-        row.BridgeID = 1
-        row.LoadXML(New Process_XML(ConfigPath), 1)
-        row.ConnectCOM()
-        If row.ServerMode = COM2TCP.EnumServerMode.Server Then
-            row.ServerListen()
-        ElseIf row.ServerMode = COM2TCP.EnumServerMode.Client Then
-            row.ConnectTCP()
-        End If
-        Return row
+        Dim window As New BridgeWindow()
+        window.Invoke(Sub(row)
+                          row.BridgeID = 1
+                          row.LoadXML(New Process_XML(ConfigPath), 1)
+                          row.ConnectCOM()
+                          If row.ServerMode = COM2TCP.EnumServerMode.Server Then
+                              row.ServerListen()
+                          ElseIf row.ServerMode = COM2TCP.EnumServerMode.Client Then
+                              row.ConnectTCP()
+                          End If
+                      End Sub)
+        Return window
     End Function
 
     Public Function WaitUntil(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 5) As Boolean
@@ -98,6 +94,48 @@ Public Module Bridges
     End Function
 
 End Module
+
+''' <summary>
+''' A bridge row in a window whose message loop runs on a thread of its own, as frmMain's rows do in
+''' the program, so what the bridge shows waits on that loop. The window and the row are made, closed
+''' and disposed on that thread; Dispose ends the loop and waits for the thread.
+''' </summary>
+Public Class BridgeWindow
+    Implements IDisposable
+
+    Private ReadOnly _ui As Thread
+    Private _window As Form
+    Private _row As COM2TCP
+
+    Public Sub New()
+        Dim shown As New ManualResetEvent(False)
+        _ui = New Thread(Sub()
+                             _window = New Form()
+                             _row = New COM2TCP()
+                             _window.Controls.Add(_row)
+                             AddHandler _window.Shown, Sub() shown.Set()
+                             Application.Run(_window)
+                         End Sub) With {.IsBackground = True}
+        _ui.Start()
+        shown.WaitOne()
+    End Sub
+
+    Public ReadOnly Property Row As COM2TCP
+        Get
+            Return _row
+        End Get
+    End Property
+
+    ''' <summary>Runs action with the row on the window's thread and waits for it.</summary>
+    Public Sub Invoke(ByVal action As Action(Of COM2TCP))
+        _window.Invoke(action, _row)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _window.Invoke(New MethodInvoker(AddressOf _window.Close))
+        _ui.Join()
+    End Sub
+End Class
 
 ''' <summary>A pair of linked terminals made by socat: the program opens "COMn:", the test "COMn.peer".</summary>
 Public Class Pty
