@@ -131,7 +131,12 @@ Public Class BridgeWindow
         _window.Invoke(action, _row)
     End Sub
 
+    ''' <summary>
+    ''' The row turns its display off only in its Disposed handler, once its handles are gone, so a
+    ''' connection that drops while the window closes would be shown on no window; it is off first.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        Invoke(Sub(row) row.flagDisplay = False)
         _window.Invoke(New MethodInvoker(AddressOf _window.Close))
         _ui.Join()
     End Sub

@@ -64,37 +64,39 @@ Public Class MainWindowTests
     <Fact>
     Public Sub SettingsDialogSavesWhatLoadXmlReadsBack()
         WriteConfig(Bridge(1, "COM7", "127.0.0.1", 9101, COM2TCP.EnumServerMode.Client))
-        Dim dlg As New frmSetup()
-        dlg._BridgeID = 1
-        dlg.Show()
-        Find(Of TextBox)(dlg, "txtComPort").Text = "COM5"
-        Find(Of TextBox)(dlg, "txtIPOrName_DeviceID").Text = "localhost"
-        Find(Of TextBox)(dlg, "txtTcpPort_DevicePort").Text = "4002"
-        Find(Of ComboBox)(dlg, "cboTCPMode").SelectedIndex = 1
-        Find(Of Button)(dlg, "cmdSave").PerformClick()
-        Assert.Equal(DialogResult.OK, dlg.DialogResult)
+        Using dlg As New frmSetup()
+            dlg._BridgeID = 1
+            dlg.Show()
+            Find(Of TextBox)(dlg, "txtComPort").Text = "COM5"
+            Find(Of TextBox)(dlg, "txtIPOrName_DeviceID").Text = "localhost"
+            Find(Of TextBox)(dlg, "txtTcpPort_DevicePort").Text = "4002"
+            Find(Of ComboBox)(dlg, "cboTCPMode").SelectedIndex = 1
+            Find(Of Button)(dlg, "cmdSave").PerformClick()
+            Assert.Equal(DialogResult.OK, dlg.DialogResult)
 
-        Dim row As New COM2TCP()
-        row.BridgeID = dlg._BridgeID
-        row.ComPort = dlg._ComPort
-        row.IPorName = dlg._IPorName
-        row.TCPPort = dlg._TCPPort
-        row.ServerMode = dlg._ServerMode
-        row.LuuXML()
+            Dim row As New COM2TCP()
+            row.BridgeID = dlg._BridgeID
+            row.ComPort = dlg._ComPort
+            row.IPorName = dlg._IPorName
+            row.TCPPort = dlg._TCPPort
+            row.ServerMode = dlg._ServerMode
+            row.LuuXML()
 
-        Dim reread As New COM2TCP()
-        reread.LoadXML(New Process_XML(ConfigPath), 1)
-        Assert.Equal({"COM5", "localhost", "4002", "Server"}, RowTexts(reread))
+            Dim reread As New COM2TCP()
+            reread.LoadXML(New Process_XML(ConfigPath), 1)
+            Assert.Equal({"COM5", "localhost", "4002", "Server"}, RowTexts(reread))
+        End Using
     End Sub
 
     <Fact>
     Public Sub SettingsDialogKeepsTheSavedReconnectAndAsksNoHostOfAServer()
-        Dim dlg As New frmSetup() With {._BridgeID = 1, ._ComPort = "COM5", ._TCPPort = 4002, ._Reconnect = 7,
-                                        ._ServerMode = COM2TCP.EnumServerMode.Server}
-        dlg.Show()
-        Assert.Null(Click(Find(Of Button)(dlg, "cmdSave")))
-        Assert.Equal(DialogResult.OK, dlg.DialogResult)
-        Assert.Equal(7, dlg._Reconnect)
+        Using dlg As New frmSetup() With {._BridgeID = 1, ._ComPort = "COM5", ._TCPPort = 4002, ._Reconnect = 7,
+                                            ._ServerMode = COM2TCP.EnumServerMode.Server}
+            dlg.Show()
+            Assert.Null(Click(Find(Of Button)(dlg, "cmdSave")))
+            Assert.Equal(DialogResult.OK, dlg.DialogResult)
+            Assert.Equal(7, dlg._Reconnect)
+        End Using
     End Sub
 
     <Fact>
