@@ -19,9 +19,15 @@ Public Class BridgeTests
             Assert.Equal("from tcp", pty.Receive(8))
             Assert.True(WaitUntil(Function() row.RecieveCOM = 8 AndAlso row.RecieveTCP = 8))
 
-            Dim second = Connect(9311)
-            Send(second, "at once")
-            Assert.Equal(0, first.GetStream().Read(New Byte(0) {}, 0, 1))
+            ' The second client connects and sends while the window is busy, so its bytes come before
+            ' the handler that reports it connected has shown it and logged it in.
+            Dim second As TcpClient = Nothing, firstRead = -1
+            window.Invoke(Sub(busy)
+                              second = Connect(9311)
+                              Send(second, "at once")
+                              firstRead = first.GetStream().Read(New Byte(0) {}, 0, 1)
+                          End Sub)
+            Assert.Equal(0, firstRead)
             Assert.Equal("at once", pty.Receive(7))
             pty.Send("to second")
             Assert.Equal("to second", ReceiveText(second, 9))
@@ -53,9 +59,11 @@ Public Class BridgeTests
             Assert.Equal("from com", ReceiveText(remote, 8))
 
             remote.Close()
+            ' Once the drop is shown, the listener takes the new connection and greets at once while
+            ' the window is busy, so the greeting comes before the connection is shown.
+            Assert.True(WaitUntil(Function() Find(Of TextBox)(row, "txtStatus").Text = "-"))
             Dim again = listener.AcceptTcpClientAsync()
-            Assert.True(again.Wait(15000))
-            Send(again.Result, "greet")
+            window.Invoke(Sub(busy) If again.Wait(15000) Then Send(again.Result, "greet"))
             Assert.Equal("greet", pty.Receive(5))
             pty.Send("again")
             again.Result.ReceiveTimeout = 5000
