@@ -152,6 +152,10 @@ Public Class BridgeTests
             Threading.Thread.Sleep(500)
             pty.Send("started")
             Assert.Equal("started", ReceiveText(tcp, 7))
+            ' These bridges run until the process ends; their connection is dropped now, not at the
+            ' runner's exit, and the bridge sees that within 200 ms.
+            tcp.Close()
+            Threading.Thread.Sleep(500)
         End Using
     End Sub
 

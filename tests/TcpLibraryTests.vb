@@ -65,6 +65,8 @@ Public Class TcpLibraryTests
         Assert.True(WaitUntil(Function() status.Contains(Tuple.Create(ids(0), False))))
         Assert.Equal(0, first.GetStream().Read(New Byte(0) {}, 0, 1))
         Assert.False(server.SendDataByte(ids(0), Encoding.UTF8.GetBytes("x")))
+        second.Close()
+        Assert.True(WaitUntil(Function() status.Contains(Tuple.Create(ids(1), False))))
         server.stopListen()
     End Sub
 
@@ -75,10 +77,12 @@ Public Class TcpLibraryTests
         Dim first = Connect(9403)
         Up(status, 1)
         Dim second = Connect(9403)
-        Up(status, 2)
+        Dim ids = Up(status, 2)
         Assert.Equal(0, first.GetStream().Read(New Byte(0) {}, 0, 1))
         Assert.True(server.SendDataByte("", Encoding.UTF8.GetBytes("only")))
         Assert.Equal("only", ReceiveText(second, 4))
+        second.Close()
+        Assert.True(WaitUntil(Function() status.Contains(Tuple.Create(ids(1), False))))
         server.stopListen()
     End Sub
 
